@@ -1,8 +1,5 @@
 Public Class AppGlobal
 
-    ''' <summary>
-    ''' Resets every website profile property and saves the profile.
-    ''' </summary>
     Public Shared Sub ClearWebsiteProfileProperties(ByVal profile As System.Web.Profile.ProfileBase)
         For Each prop As System.Configuration.SettingsProperty In System.Web.Profile.ProfileBase.Properties
             profile.SetPropertyValue(prop.Name, String.Empty)

@@ -13,9 +13,6 @@ Partial Public Class GenericPopupMobile
     Protected WithEvents lblTitle As Label
     Protected WithEvents lblMessage As Label
 
-    ''' <summary>
-    ''' Shows the popup, hidden until then, with the title, the message and an OK button.
-    ''' </summary>
     Public Sub ShowPopup(ByVal button As PopUpButton, ByVal icon As PopUpIcon, ByVal title As String, ByVal message As String, ByVal okUrl As String, ByVal cancelUrl As String)
         lblTitle.Text = title
         lblMessage.Text = message

@@ -1,5 +1,5 @@
--- Stand-in for the site's SQL Server membership database: the table that Mono's SQLite
--- membership provider uses, the one of stubs/SqliteProfileProvider.vb, and one member (see README.md).
+-- Stand-in for the site's SQL Server membership database: the tables of Mono's SQLite
+-- membership provider and of stubs/SqliteProfileProvider.vb, and one member.
 CREATE TABLE Users (pId GUID PRIMARY KEY, Username TEXT, ApplicationName TEXT, Email TEXT, Comment TEXT, Password TEXT, PasswordQuestion TEXT, PasswordAnswer TEXT, IsApproved BOOL, LastActivityDate DATETIME, LastLoginDate DATETIME, LastPasswordChangedDate DATETIME, CreationDate DATETIME, IsLockedOut BOOL, LastLockedOutDate DATETIME, FailedPasswordAttemptCount INTEGER, FailedPasswordAttemptWindowStart DATETIME, FailedPasswordAnswerAttemptCount INTEGER, FailedPasswordAnswerAttemptWindowStart DATETIME);
 CREATE TABLE ProfileData (Username TEXT, Name TEXT, Value TEXT, PRIMARY KEY (Username, Name));
 .parameter set @email member@example.com

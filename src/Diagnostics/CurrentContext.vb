@@ -14,9 +14,6 @@ Namespace Diagnostics
             End Set
         End Property
 
-        ''' <summary>
-        ''' E-mails the site's error address the page name and the exception with its stack trace.
-        ''' </summary>
         Public Shared Sub SendErrorEmail(ByVal ex As Exception)
             AppGlobal.SendEmail(ConfigurationManager.AppSettings("ErrorEmailAddress"), "Error on " + PageName, "Page: " + PageName + vbCrLf + ex.ToString())
         End Sub
