@@ -17,7 +17,7 @@ Public Class SqliteProfileProvider
         For Each prop As SettingsProperty In properties
             Dim value As New SettingsPropertyValue(prop)
             Dim stored As Object = Execute("SELECT Value FROM ProfileData WHERE Username = @Username AND Name = @Name", context("UserName"), prop.Name, Nothing)
-            If stored IsNot Nothing Then value.SerializedValue = stored
+            If TypeOf stored Is String Then value.SerializedValue = stored
             values.Add(value)
         Next
         Return values
