@@ -1,7 +1,7 @@
 Public Class AppGlobal
 
-    Public Shared Sub ClearWebsiteProfileProperties(ByVal profile As System.Web.Profile.ProfileBase)
-        For Each prop As System.Configuration.SettingsProperty In System.Web.Profile.ProfileBase.Properties
+    Public Shared Sub ClearWebsiteProfileProperties(ByVal profile As ProfileBase)
+        For Each prop As SettingsProperty In ProfileBase.Properties
             profile.SetPropertyValue(prop.Name, String.Empty)
         Next
         profile.Save()
