@@ -135,7 +135,7 @@ Partial Public Class mobile_CydeTec_login
     End Sub
 
     Protected Sub lbtnForgotPassword_Click(sender As Object, e As EventArgs)
-        If (Not String.IsNullOrEmpty(txtEmail.Text.Trim())) AndAlso New Regex("^([\w\.\-]+)@([\w\-]+)((\.(\w){2,3})+)$").IsMatch(txtEmail.Text.Trim()) Then
+        If (Not String.IsNullOrEmpty(txtEmail.Text.Trim())) AndAlso New Regex("^([\w\.\-]+)@([\w\-]+)((\.(\w){2,})+)$").IsMatch(txtEmail.Text.Trim()) Then
             ' The e-mail is used as the membership user name. Passing False leaves the user's
             ' last-activity time unchanged. An unknown address shows neither the popup nor an
             ' error.

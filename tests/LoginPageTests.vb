@@ -90,10 +90,12 @@ Public Class LoginPageTests
         Assert.Contains("A valid email address is required.", browser.Html)
     End Sub
 
-    <Fact>
-    Public Sub ForgotPasswordForNoMemberShowsNothing()
+    <Theory>
+    <InlineData("nobody@example.com")>
+    <InlineData("nobody@example.info")>
+    Public Sub ForgotPasswordForNoMemberShowsNothing(ByVal email As String)
         browser.Open()
-        Assert.Empty(MailsDuring(Sub() browser.PostBack("lbtnForgotPassword", "txtEmail", "nobody@example.com")))
+        Assert.Empty(MailsDuring(Sub() browser.PostBack("lbtnForgotPassword", "txtEmail", email)))
         Assert.DoesNotContain("Email Sent", browser.Html)
         Assert.DoesNotContain("lblLoginError", browser.Html)
     End Sub
