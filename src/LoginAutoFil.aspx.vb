@@ -60,7 +60,7 @@ Partial Public Class mobile_CydeTec_login
         If (HttpContext.Current.Request.UrlReferrer IsNot Nothing) Then
             ' Only the referrer's path is checked, lowercased, as a substring, so any path
             ' containing "obsalia" anywhere matches.
-            If (HttpContext.Current.Request.UrlReferrer.AbsolutePath.ToLower.ToString().Contains("obsalia")) Then
+            If (HttpContext.Current.Request.UrlReferrer.AbsolutePath.ToLower.Contains("obsalia")) Then
                 HttpContext.Current.Response.Redirect("/mobile/obsalia/login.aspx?" + HttpContext.Current.Request.QueryString.ToString())
             End If
         End If
