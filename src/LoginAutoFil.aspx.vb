@@ -102,12 +102,6 @@ Partial Public Class mobile_CydeTec_login
             Session("tires") = Nothing
             Session("brand") = Nothing
             Session("hear") = Nothing
-            Session("vehicles") = Nothing
-            Session("age") = Nothing
-            Session("years") = Nothing
-            Session("tires") = Nothing
-            Session("brand") = Nothing
-            Session("hear") = Nothing
         End If
     End Sub
 
